@@ -44,6 +44,7 @@ Partial Class Form1
         Me.ChkAuthor = New System.Windows.Forms.CheckBox()
         Me.txtCopyRight = New System.Windows.Forms.TextBox()
         Me.ChkCopyRight = New System.Windows.Forms.CheckBox()
+        Me.lnkClearProperties = New System.Windows.Forms.LinkLabel()
         Me.TabPage2 = New System.Windows.Forms.TabPage()
         Me.RbRemoveAll = New System.Windows.Forms.RadioButton()
         Me.lblStep = New System.Windows.Forms.Label()
@@ -156,6 +157,7 @@ Partial Class Form1
         '
         'TabPage1
         '
+        Me.TabPage1.Controls.Add(Me.lnkClearProperties)
         Me.TabPage1.Controls.Add(Me.chkSoftwareTag)
         Me.TabPage1.Controls.Add(Me.txtSoftwareTag)
         Me.TabPage1.Controls.Add(Me.txtSubject)
@@ -278,6 +280,16 @@ Partial Class Form1
         Me.ChkCopyRight.Text = "版权信息："
         Me.ChkCopyRight.UseVisualStyleBackColor = True
         '
+        'lnkClearProperties
+        '
+        Me.lnkClearProperties.AutoSize = True
+        Me.lnkClearProperties.Location = New System.Drawing.Point(25, 158)
+        Me.lnkClearProperties.Name = "lnkClearProperties"
+        Me.lnkClearProperties.Size = New System.Drawing.Size(89, 12)
+        Me.lnkClearProperties.TabIndex = 20
+        Me.lnkClearProperties.TabStop = True
+        Me.lnkClearProperties.Text = "如何删除属性？"
+        '
         'TabPage2
         '
         Me.TabPage2.Controls.Add(Me.RbRemoveAll)
@@ -390,4 +402,5 @@ Partial Class Form1
     Friend WithEvents ListBox1 As ListBox
     Friend WithEvents chkSoftwareTag As CheckBox
     Friend WithEvents txtSoftwareTag As TextBox
+    Friend WithEvents lnkClearProperties As LinkLabel
 End Class

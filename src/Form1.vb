@@ -119,7 +119,7 @@ NEXT_LOOP:
         ListBox1.Items.Clear()
     End Sub
 
-    Private Sub lnkClearProperties_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
+    Private Sub lnkClearProperties_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkClearProperties.LinkClicked
         MsgBox("勾选要删除的属性，并清空输入框，然后应用修改，即可实现属性删除。", vbInformation, "批量图片属性元数据修改工具")
     End Sub
 
