@@ -99,6 +99,12 @@ Friend Class Dialogs
         DirectCast(dialog.Controls("Button2"), Button).PerformClick()
     End Sub
 
+    ''' <summary>Drops the paths onto the main form's file list.</summary>
+    Shared Sub Drop(main As Form1, ParamArray paths() As String)
+        Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, paths), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
+        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main.ListBox1, {e})
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         timer.Dispose()
     End Sub

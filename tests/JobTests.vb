@@ -10,11 +10,6 @@ Public Class JobTests
         Return main.ListBox1.Items.Cast(Of String)().ToArray()
     End Function
 
-    Private Shared Sub Drop(main As Form1, ParamArray paths() As String)
-        Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, paths), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
-        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main.ListBox1, {e})
-    End Sub
-
     ''' <summary>A 4x3 TIFF written by System.Drawing.</summary>
     Private Shared Function NewTiff(folder As String) As String
         Dim file = Path.Combine(folder, "photo.tif")
@@ -126,9 +121,9 @@ Public Class JobTests
                                                    DirectCast(f.Controls("Button2"), Button).PerformClick()
                                                End Sub)
                             Dim main = d.Main()
-                            Drop(main, a, a)
+                            Dialogs.Drop(main, a, a)
                             Assert.Equal({"FrmReg", "文件已经存在于列表中！"}, d.Log)
-                            Drop(main, sub1)
+                            Dialogs.Drop(main, sub1)
                             Assert.Equal(sub1, shown)
                             Assert.Equal({a, Path.Combine(sub1, "b.tif")}, Items(main))
                             main.Close()

@@ -1,5 +1,4 @@
 Imports System.Drawing.Imaging
-Imports System.Reflection
 
 ''' <summary>The rules and error paths that the jobs rest on.</summary>
 Public Class RuleTests
@@ -53,8 +52,7 @@ Public Class RuleTests
         Dialogs.Run(Sub()
                         Using d As New Dialogs()
                             Dim main = d.Main()
-                            Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, names), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
-                            GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main.ListBox1, {e})
+                            Dialogs.Drop(main, names)
                             Assert.Equal(names.Take(3), main.ListBox1.Items.Cast(Of String)())
                             main.Close()
                         End Using
