@@ -4,7 +4,7 @@ Imports System.Text
 
 ''' <summary>One test for each job the program offers, through its own forms and modules.</summary>
 Public Class JobTests
-    Const Limit = "未激活版本每次只能处理不超过2个文件！"
+    Friend Const Limit = "未激活版本每次只能处理不超过2个文件！"
 
     Private Shared Function Items(main As Form1) As String()
         Return main.ListBox1.Items.Cast(Of String)().ToArray()

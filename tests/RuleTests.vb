@@ -79,7 +79,7 @@ Public Class RuleTests
                             main.BtnRemoveAllFiles.PerformClick()
                             main.BtnAddFile.PerformClick()
                             Assert.Equal({a, b}, main.ListBox1.Items.Cast(Of String)())
-                            Assert.Equal({"FrmReg", "未激活版本每次只能处理不超过2个文件！", "FrmReg"}, d.Log)
+                            Assert.Equal({"FrmReg", JobTests.Limit, "FrmReg"}, d.Log)
                             main.Close()
                         End Using
                     End Sub)
