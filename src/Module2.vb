@@ -38,11 +38,11 @@ Module Module2
                 newProperty = img.GetPropertyItem(img.PropertyIdList(0))
 
             Else
-                ' 如果没有任何属性，尝试获取版权信息属性作为模板
+                ' 如果没有任何属性，新建一个空的属性项作为模板
 
 
                 Try
-                    newProperty = img.GetPropertyItem(33432)
+                    newProperty = CType(Activator.CreateInstance(GetType(PropertyItem), True), PropertyItem)
                 Catch ex As Exception
                     Throw New InvalidOperationException("无法创建PropertyItem模板")
                 End Try
@@ -86,6 +86,7 @@ Module Module2
 
         ' 覆盖原文件
         If Not isWriteOnImage Then File.Copy(tempImagePath, imagePath, True)
+        File.Delete(tempImagePath)
 
     End Sub
 
@@ -142,8 +143,8 @@ Module Module2
                 Dim encoderParams As New EncoderParameters(1)
                 encoderParams.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.SaveFlag, 18L)
 
-                ' 4. 获取JPEG编码器
-                Dim codecInfo As ImageCodecInfo = GetEncoder(ImageFormat.Jpeg)
+                ' 4. 获取原图格式的编码器
+                Dim codecInfo As ImageCodecInfo = GetEncoder(img.RawFormat)
 
                 ' 5. 保存新图像，自动丢弃所有元数据
                 newImg.Save(tempImagePath, codecInfo, encoderParams)
@@ -152,6 +153,7 @@ Module Module2
 
         ' 覆盖原文件
         File.Copy(tempImagePath, filePath, True)
+        File.Delete(tempImagePath)
 
 
     End Sub
@@ -569,6 +571,13 @@ Module Module2
                 If tag = 33723 AndAlso byteCount > 0 AndAlso dataOffset > 0 Then WipeIPTCData(destStream, dataOffset, byteCount)   ' 清理 IPTC 数据
                 If tag = 700 AndAlso byteCount > 0 AndAlso dataOffset > 0 Then WipeXMPData(destStream, dataOffset, byteCount)   ' 清理 XMP 数据
 
+
+                ' 清零其他存放在条目之外的值（如较长的作者、描述、版权文字）
+                If tag <> 33723 AndAlso tag <> 700 AndAlso byteCount > 4 AndAlso dataOffset < destStream.Length Then
+                    destStream.Position = dataOffset
+                    Dim zeros(CInt(Math.Min(byteCount, destStream.Length - dataOffset)) - 1) As Byte
+                    destStream.Write(zeros, 0, zeros.Length)
+                End If
 
                 ' 对于ExifIFD, GPSIFD，递归处理
                 If isMainIfd AndAlso (tag = &H8769 OrElse tag = &H8825) Then     ' ExifIFD(34665),GPSIFD(34853)

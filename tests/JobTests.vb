@@ -152,7 +152,8 @@ Public Class JobTests
     <Fact>
     Sub SetProperties_WritesEachTickedFieldAndSkipsAFileThatIsNoImage()
         Dim dir = Dialogs.Folder()
-        Dim tif = NewTiff(dir), fake = Path.Combine(dir, "fake.jpg")
+        Dim tif = NewTiff(dir), fake = Path.Combine(dir, "fake.jpg"), jpg = Path.Combine(dir, "plain.jpg")
+        File.WriteAllBytes(jpg, Encode(ImageFormat.Jpeg))
         File.WriteAllText(fake, "not an image")
         Dialogs.Run(Sub()
                         Using d As New Dialogs()
@@ -169,7 +170,7 @@ Public Class JobTests
                             Assert.True(main.ChkCaption.Checked AndAlso main.ChkAuthor.Checked AndAlso main.ChkCopyRight.Checked AndAlso main.ChkBZ.Checked AndAlso main.ChkSubject.Checked)
                             Assert.True(main.BtnApply.Enabled)
                             main.chkSoftwareTag.Checked = True
-                            main.ListBox1.Items.AddRange({fake, tif})
+                            main.ListBox1.Items.AddRange({fake, tif, jpg})
                             main.BtnApply.PerformClick()
                             Assert.Equal({"FrmReg", "没有待处理文件！", fake & "不是合法的JPEG或TIFF文件，跳过处理！", "属性设置完成！"}, d.Log)
                             Assert.False(main.BtnApply.Enabled)
@@ -209,8 +210,9 @@ Public Class JobTests
                             main.Close()
                         End Using
                     End Sub)
+        Assert.Equal("TIFF", GetRealImageType(small))
         Using img = Image.FromFile(small)
-            Assert.Empty(img.PropertyIdList)
+            Assert.Equal({256, 257, 258, 259, 262, 273, 274, 277, 278, 279, 284}, img.PropertyIdList.OrderBy(Function(i) i))
         End Using
         Assert.Equal(plainJpg, File.ReadAllBytes(bigJpg))
         Using img = Image.FromFile(bigJpg)
@@ -218,6 +220,7 @@ Public Class JobTests
         End Using
         Dim data = File.ReadAllBytes(bigTif)
         Assert.Equal({256, 257, 258, 259, 262, 273, 277, 278, 279, 305, 65535, 65535, 65535, 65535, 65535}, Tiff.Tags(data, 8).OrderBy(Function(t) t))
+        Assert.DoesNotContain("caption", Encoding.ASCII.GetString(data))
         Dim exifAt = 8 + 2 + 12 * 15 + 4
         Assert.Equal({65535}, Tiff.Tags(data, exifAt))
         Assert.Equal({65535}, Tiff.Tags(data, exifAt + 18))

@@ -13,15 +13,9 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Sub WritePropertiesInfo_RefusesAMissingFileAndAnImageWithNoPropertyToCopy()
-        Dim dir = Dialogs.Folder()
-        Dim jpg = Path.Combine(dir, "plain.jpg")
-        Using bitmap As New Bitmap(4, 3)
-            bitmap.Save(jpg, ImageFormat.Jpeg)
-        End Using
+    Sub WritePropertiesInfo_RefusesAMissingFile()
         Dim values As New Dictionary(Of Integer, String) From {{270, "x"}}
-        Assert.Equal("文件不存在", Assert.Throws(Of ArgumentException)(Sub() WritePropertiesInfo(Path.Combine(dir, "missing.jpg"), values)).Message)
-        Assert.Equal("无法创建PropertyItem模板", Assert.Throws(Of InvalidOperationException)(Sub() WritePropertiesInfo(jpg, values)).Message)
+        Assert.Equal("文件不存在", Assert.Throws(Of ArgumentException)(Sub() WritePropertiesInfo(Path.Combine(Dialogs.Folder(), "missing.jpg"), values)).Message)
     End Sub
 
     <Fact>
