@@ -67,9 +67,10 @@ Public Class Form1
             MsgBox("没有待处理文件！", vbInformation, "批量图片属性元数据修改工具")
             Exit Sub
         End If
-        ' Disabled before the loop because DoEvents below lets clicks through. Without this a
-        ' second batch could start mid-run.
+        ' Disabled before the loop, with the tabs whose boxes would enable it again, because
+        ' DoEvents below lets clicks through. Without this a second batch could start mid-run.
         BtnApply.Enabled = False
+        TabControl1.Enabled = False
         For i = 0 To ListBox1.Items.Count - 1
             Dim fileType As String = GetRealImageType(ListBox1.Items(i))
             ' A file that fails this check is reported and skipped. The rest of the batch
@@ -102,6 +103,7 @@ Public Class Form1
 NEXT_LOOP:
         Next i
         lblStep.Text = ""
+        TabControl1.Enabled = True
         ' Unactivated copies leave Apply disabled after a run. The CheckedChanged/tab handler is
         ' then the only thing that turns it back on.
         If gIsReg Then BtnApply.Enabled = True
@@ -230,18 +232,19 @@ NEXT_LOOP:
                 Using reader As New StreamReader(settingsPath)
                     Dim serializer As New XmlSerializer(GetType(FormSettings))
                     Dim settings As FormSettings = DirectCast(serializer.Deserialize(reader), FormSettings)
+                    ' Restore textbox values first. Their TextChanged handlers tick the boxes, and the saved
+                    ' checkbox states below then set each box back.
+                    For Each tbState In settings.TextboxValues
+                        Dim ctrl As Control = TabPage1.Controls.Find(tbState.ControlName, True).FirstOrDefault()
+                        If TypeOf ctrl Is TextBox Then
+                            DirectCast(ctrl, TextBox).Text = tbState.TextValue
+                        End If
+                    Next
                     ' Restore checkbox states
                     For Each cbState In settings.CheckboxStates
                         Dim ctrl As Control = TabPage1.Controls.Find(cbState.ControlName, True).FirstOrDefault()
                         If TypeOf ctrl Is CheckBox Then
                             DirectCast(ctrl, CheckBox).Checked = cbState.IsChecked
-                        End If
-                    Next
-                    ' Restore textbox values
-                    For Each tbState In settings.TextboxValues
-                        Dim ctrl As Control = TabPage1.Controls.Find(tbState.ControlName, True).FirstOrDefault()
-                        If TypeOf ctrl Is TextBox Then
-                            DirectCast(ctrl, TextBox).Text = tbState.TextValue
                         End If
                     Next
                 End Using

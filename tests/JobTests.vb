@@ -250,11 +250,14 @@ Public Class JobTests
                         Using d As New Dialogs()
                             Dim main = d.Main()
                             main.txtCaption.Text = "保存的标题"
+                            main.txtAuthor.Text = "保存的作者"
+                            main.ChkAuthor.Checked = False
                             main.Close()
                             main = d.Main(keepSettings:=True)
                             Assert.True(main.ChkCaption.Checked)
                             Assert.Equal("保存的标题", main.txtCaption.Text)
                             Assert.False(main.ChkAuthor.Checked)
+                            Assert.Equal("保存的作者", main.txtAuthor.Text)
                             main.Close()
                             File.WriteAllText(Dialogs.SettingsPath, "<broken")
                             main = d.Main(keepSettings:=True)
