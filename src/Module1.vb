@@ -112,7 +112,7 @@ Module Module1
                     Return ParseSLongArray(prop.Value)
 
                 Case 10 'Only for Exif of general image file format (DCF)."
-                    Return ParseSRational(prop.Value, 0).ToString
+                    Return String.Join(" ", Enumerable.Range(0, prop.Value.Length \ 8).Select(Function(k) ParseSRational(prop.Value, k * 8)))
 
                 Case Else
                     Return "未知格式"
@@ -127,9 +127,9 @@ Module Module1
         If data.Length < 24 Then Return "数据不完整"
 
         Try
-            Dim degree As Double = BitConverter.ToUInt32(data, 0) / BitConverter.ToUInt32(data, 4)
-            Dim minute As Double = BitConverter.ToUInt32(data, 8) / BitConverter.ToUInt32(data, 12)
-            Dim second As Double = BitConverter.ToUInt32(data, 16) / BitConverter.ToUInt32(data, 20)
+            Dim degree As Double = If(BitConverter.ToUInt32(data, 4) = 0, 0.0, BitConverter.ToUInt32(data, 0) / BitConverter.ToUInt32(data, 4))
+            Dim minute As Double = If(BitConverter.ToUInt32(data, 12) = 0, 0.0, BitConverter.ToUInt32(data, 8) / BitConverter.ToUInt32(data, 12))
+            Dim second As Double = If(BitConverter.ToUInt32(data, 20) = 0, 0.0, BitConverter.ToUInt32(data, 16) / BitConverter.ToUInt32(data, 20))
 
             Return degree.ToString & "°" & minute & "'" & second & "''"
         Catch
@@ -150,7 +150,7 @@ Module Module1
                 Dim numerator As UInt32 = BitConverter.ToUInt32(data, i)
                 ' 读取denominator (4字节)
                 Dim denominator As UInt32 = BitConverter.ToUInt32(data, i + 4)
-                result.Append(CStr(numerator / denominator) + " ")
+                result.Append(CStr(If(denominator = 0, 0.0, numerator / denominator)) + " ")
 
 
             End If
