@@ -1,5 +1,3 @@
-Imports System.Drawing.Imaging
-
 ''' <summary>The rules and error paths that the jobs rest on.</summary>
 Public Class RuleTests
     <Fact>
