@@ -26,7 +26,7 @@ Partial Class Form1
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer()
         Me.ListBox1 = New System.Windows.Forms.ListBox()
         Me.Panel1 = New System.Windows.Forms.Panel()
-        Me.BtnUniteAddFolderFiles = New System.Windows.Forms.Button()
+        Me.BtnAddFolderFiles = New System.Windows.Forms.Button()
         Me.BtnRemoveAllFiles = New System.Windows.Forms.Button()
         Me.BtnRemoveFile = New System.Windows.Forms.Button()
         Me.BtnAddFile = New System.Windows.Forms.Button()
@@ -98,7 +98,7 @@ Partial Class Form1
         '
         'Panel1
         '
-        Me.Panel1.Controls.Add(Me.BtnUniteAddFolderFiles)
+        Me.Panel1.Controls.Add(Me.BtnAddFolderFiles)
         Me.Panel1.Controls.Add(Me.BtnRemoveAllFiles)
         Me.Panel1.Controls.Add(Me.BtnRemoveFile)
         Me.Panel1.Controls.Add(Me.BtnAddFile)
@@ -108,14 +108,14 @@ Partial Class Form1
         Me.Panel1.Size = New System.Drawing.Size(109, 227)
         Me.Panel1.TabIndex = 1
         '
-        'BtnUniteAddFolderFiles
+        'BtnAddFolderFiles
         '
-        Me.BtnUniteAddFolderFiles.Location = New System.Drawing.Point(19, 46)
-        Me.BtnUniteAddFolderFiles.Name = "BtnUniteAddFolderFiles"
-        Me.BtnUniteAddFolderFiles.Size = New System.Drawing.Size(75, 23)
-        Me.BtnUniteAddFolderFiles.TabIndex = 11
-        Me.BtnUniteAddFolderFiles.Text = "添加文件夹"
-        Me.BtnUniteAddFolderFiles.UseVisualStyleBackColor = True
+        Me.BtnAddFolderFiles.Location = New System.Drawing.Point(19, 46)
+        Me.BtnAddFolderFiles.Name = "BtnAddFolderFiles"
+        Me.BtnAddFolderFiles.Size = New System.Drawing.Size(75, 23)
+        Me.BtnAddFolderFiles.TabIndex = 11
+        Me.BtnAddFolderFiles.Text = "添加文件夹"
+        Me.BtnAddFolderFiles.UseVisualStyleBackColor = True
         '
         'BtnRemoveAllFiles
         '
@@ -384,7 +384,7 @@ Partial Class Form1
     Friend WithEvents BtnAddFile As Button
     Friend WithEvents lblStep As Label
     Private WithEvents openFileDialog1 As OpenFileDialog
-    Friend WithEvents BtnUniteAddFolderFiles As Button
+    Friend WithEvents BtnAddFolderFiles As Button
     Friend WithEvents TabControl1 As TabControl
     Friend WithEvents TabPage1 As TabPage
     Friend WithEvents txtBZ As TextBox

@@ -45,7 +45,7 @@ Public Class Form1
                 ' The folder handler reads strFolder after its dialog, so the dropped path must be
                 ' set first. The handler resets it to "" once files are added.
                 strFolder = filePath
-                Me.BtnUniteAddFolderFiles_Click(sender, e)
+                Me.BtnAddFolderFiles_Click(sender, e)
             End If
         Next
     End Sub
@@ -110,14 +110,14 @@ NEXT_LOOP:
         MsgBox("属性设置完成！", vbInformation, Me.Text)
     End Sub
 
-    Private Sub BtnSplitRemoveFile_Click(sender As Object, e As EventArgs) Handles BtnRemoveFile.Click
+    Private Sub BtnRemoveFile_Click(sender As Object, e As EventArgs) Handles BtnRemoveFile.Click
         ' SelectedIndex is -1 when nothing is selected.
         If ListBox1.SelectedIndex >= 0 Then
             ListBox1.Items.RemoveAt(ListBox1.SelectedIndex)
         End If
     End Sub
 
-    Private Sub BtnSplitRemoveAllFiles_Click(sender As Object, e As EventArgs) Handles BtnRemoveAllFiles.Click
+    Private Sub BtnRemoveAllFiles_Click(sender As Object, e As EventArgs) Handles BtnRemoveAllFiles.Click
         ListBox1.Items.Clear()
     End Sub
 
@@ -146,7 +146,7 @@ NEXT_LOOP:
         End If
     End Sub
 
-    Private Sub BtnUniteAddFolderFiles_Click(sender As Object, e As EventArgs) Handles BtnUniteAddFolderFiles.Click
+    Private Sub BtnAddFolderFiles_Click(sender As Object, e As EventArgs) Handles BtnAddFolderFiles.Click
         If FrmFolder.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Dim jpgFiles() As String
             If bAddSubFolder = True Then

@@ -65,7 +65,7 @@ Public Class RuleTests
         Dialogs.Run(Sub()
                         Using d As New Dialogs(Sub(f) Dialogs.ChooseFolder(f, dir, False), Sub(f) Dialogs.Pick(f, a, b))
                             Dim main = d.Main()
-                            main.BtnUniteAddFolderFiles.PerformClick()
+                            main.BtnAddFolderFiles.PerformClick()
                             Assert.Equal(2, main.ListBox1.Items.Count)
                             Assert.Equal({"FrmReg"}, d.Log)
                             main.BtnRemoveAllFiles.PerformClick()
