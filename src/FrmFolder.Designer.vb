@@ -27,8 +27,8 @@ Partial Class FrmFolder
         Me.btnSelectFolder = New System.Windows.Forms.Button()
         Me.txtFolder = New System.Windows.Forms.TextBox()
         Me.chkSubFolder = New System.Windows.Forms.CheckBox()
-        Me.Button1 = New System.Windows.Forms.Button()
-        Me.Button2 = New System.Windows.Forms.Button()
+        Me.btnCancel = New System.Windows.Forms.Button()
+        Me.btnOK = New System.Windows.Forms.Button()
         Me.FolderBrowserDialog1 = New System.Windows.Forms.FolderBrowserDialog()
         Me.SuspendLayout()
         '
@@ -69,23 +69,23 @@ Partial Class FrmFolder
         Me.chkSubFolder.Text = "包括下级子目录下所有 JPG 和 TIFF 格式文件"
         Me.chkSubFolder.UseVisualStyleBackColor = True
         '
-        'Button1
+        'btnCancel
         '
-        Me.Button1.Location = New System.Drawing.Point(157, 127)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(75, 23)
-        Me.Button1.TabIndex = 5
-        Me.Button1.Text = "取消"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnCancel.Location = New System.Drawing.Point(157, 127)
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Size = New System.Drawing.Size(75, 23)
+        Me.btnCancel.TabIndex = 5
+        Me.btnCancel.Text = "取消"
+        Me.btnCancel.UseVisualStyleBackColor = True
         '
-        'Button2
+        'btnOK
         '
-        Me.Button2.Location = New System.Drawing.Point(326, 127)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(75, 23)
-        Me.Button2.TabIndex = 6
-        Me.Button2.Text = "确定"
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.btnOK.Location = New System.Drawing.Point(326, 127)
+        Me.btnOK.Name = "btnOK"
+        Me.btnOK.Size = New System.Drawing.Size(75, 23)
+        Me.btnOK.TabIndex = 6
+        Me.btnOK.Text = "确定"
+        Me.btnOK.UseVisualStyleBackColor = True
         '
         'FrmFolder
         '
@@ -96,8 +96,8 @@ Partial Class FrmFolder
         Me.Controls.Add(Me.label1)
         Me.Controls.Add(Me.btnSelectFolder)
         Me.Controls.Add(Me.txtFolder)
-        Me.Controls.Add(Me.Button2)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.btnOK)
+        Me.Controls.Add(Me.btnCancel)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
@@ -113,7 +113,7 @@ Partial Class FrmFolder
     Private WithEvents btnSelectFolder As System.Windows.Forms.Button
     Private WithEvents txtFolder As System.Windows.Forms.TextBox
     Private WithEvents chkSubFolder As System.Windows.Forms.CheckBox
-    Private WithEvents Button1 As System.Windows.Forms.Button
-    Private WithEvents Button2 As System.Windows.Forms.Button
+    Private WithEvents btnCancel As System.Windows.Forms.Button
+    Private WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents FolderBrowserDialog1 As FolderBrowserDialog
 End Class

@@ -2,11 +2,11 @@ Imports System.IO
 
 Public Class FrmFolder
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         Me.DialogResult = DialogResult.Cancel
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         ' Directory.Exists returns False for empty or invalid paths instead of throwing. The
         ' dialog stays open and Form1 is left unchanged.
         If Not Directory.Exists(txtFolder.Text) Then

@@ -96,7 +96,7 @@ Friend Class Dialogs
     Shared Sub ChooseFolder(dialog As Form, folder As String, subfolders As Boolean)
         dialog.Controls("txtFolder").Text = folder
         DirectCast(dialog.Controls("chkSubFolder"), CheckBox).Checked = subfolders
-        DirectCast(dialog.Controls("Button2"), Button).PerformClick()
+        DirectCast(dialog.Controls("btnOK"), Button).PerformClick()
     End Sub
 
     ''' <summary>Drops the paths onto the main form's file list.</summary>

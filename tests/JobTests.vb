@@ -88,7 +88,7 @@ Public Class JobTests
                         Using d As New Dialogs(Sub(f) Dialogs.ChooseFolder(f, dir, False),
                                                Sub(f)
                                                    Dialogs.ChooseFolder(f, missing, True)
-                                                   DirectCast(f.Controls("Button1"), Button).PerformClick()
+                                                   DirectCast(f.Controls("btnCancel"), Button).PerformClick()
                                                End Sub,
                                                Sub(browser) browser.Close(),
                                                Sub(f) Dialogs.ChooseFolder(f, dir, True),
@@ -118,7 +118,7 @@ Public Class JobTests
         Dialogs.Run(Sub()
                         Using d As New Dialogs(Sub(f)
                                                    shown = f.Controls("txtFolder").Text
-                                                   DirectCast(f.Controls("Button2"), Button).PerformClick()
+                                                   DirectCast(f.Controls("btnOK"), Button).PerformClick()
                                                End Sub)
                             Dim main = d.Main()
                             Dialogs.Drop(main, a, a)
