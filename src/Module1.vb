@@ -85,7 +85,7 @@ Module Module1
                 ' IFD Entry Type (2 bytes) 1-12
                 Case 1
 
-                    Return IsUnicodeDisplayString(prop.Value)
+                    Return ParseUnicodeString(prop.Value)
 
                 Case 2
                     Return Encoding.UTF8.GetString(prop.Value).TrimEnd(Chr(0))
@@ -168,7 +168,7 @@ Module Module1
         ' 读取denominator (4字节, signed)
         Dim denominator As Int32 = BitConverter.ToInt32(data, startIndex + 4)
         ' 避免除零
-        Return If(denominator = 0, 0.0, CDbl(numerator) / CDbl(denominator))
+        Return If(denominator = 0, 0.0, numerator / denominator)
     End Function
 
 
@@ -183,9 +183,9 @@ Module Module1
             ' 确保有足够的数据
             If i + 1 < data.Length Then
                 ' 读取值 (2字节)
-                Dim numerator As UInt16 = BitConverter.ToUInt16(data, i)
+                Dim value As UInt16 = BitConverter.ToUInt16(data, i)
 
-                result.Append(numerator.ToString + " ")
+                result.Append(value.ToString + " ")
 
 
             End If
@@ -205,9 +205,9 @@ Module Module1
             ' 确保有足够的数据
             If i + 3 < data.Length Then
                 ' 读取值 (4字节)
-                Dim numerator As UInt32 = BitConverter.ToUInt32(data, i)
+                Dim value As UInt32 = BitConverter.ToUInt32(data, i)
 
-                result.Append(numerator.ToString + " ")
+                result.Append(value.ToString + " ")
 
 
             End If
@@ -227,9 +227,9 @@ Module Module1
             ' 确保有足够的数据
             If i + 3 < data.Length Then
                 ' 读取值 (4字节, signed)
-                Dim numerator As Int32 = BitConverter.ToInt32(data, i)
+                Dim value As Int32 = BitConverter.ToInt32(data, i)
 
-                result.Append(numerator.ToString + " ")
+                result.Append(value.ToString + " ")
 
 
             End If
@@ -239,7 +239,7 @@ Module Module1
     End Function
 
 
-    Public Function IsUnicodeDisplayString(data As Byte()) As String
+    Public Function ParseUnicodeString(data As Byte()) As String
         ' 空值检查
         If data Is Nothing OrElse data.Length < 2 Then Return ""
 
