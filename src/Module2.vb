@@ -1,7 +1,5 @@
 Imports System.Drawing.Imaging
 Imports System.IO
-Imports System.IO.Stream
-Imports System.Management
 Imports System.Text
 
 Module Module2
@@ -141,7 +139,7 @@ Module Module2
 
                 ' 3. 设置编码器参数
                 Dim encoderParams As New EncoderParameters(1)
-                encoderParams.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.SaveFlag, 18L)
+                encoderParams.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.SaveFlag, CLng(EncoderValue.MultiFrame))
 
                 ' 4. 获取原图格式的编码器
                 Dim codecInfo As ImageCodecInfo = GetEncoder(img.RawFormat)
@@ -242,7 +240,7 @@ Module Module2
                             Dim sosLenLow As Integer = reader.ReadByte() ' 0xDA后的第二个字节
                             If sosLenHigh = -1 Then Exit While
                             If sosLenLow = -1 Then Exit While
-                            Dim sosLength As Integer = (CInt(sosLenHigh) << 8) Or CInt(sosLenLow)
+                            Dim sosLength As Integer = (sosLenHigh << 8) Or sosLenLow
                             writer.WriteByte(sosLenHigh) ' 写入长度高字节
                             writer.WriteByte(sosLenLow) ' 写入长度低字节
                             Dim sosSegment(sosLength - 3) As Byte '长度需要减去前面已经读取的字节
@@ -289,7 +287,7 @@ Module Module2
                             Dim lenByte2 As Integer = reader.ReadByte()
                             If lenByte1 = -1 Then Exit While
                             If lenByte2 = -1 Then Exit While
-                            Dim segmentLength As Integer = (CInt(lenByte1) << 8) Or CInt(lenByte2)
+                            Dim segmentLength As Integer = (lenByte1 << 8) Or lenByte2
                             ' 段长度包含自身2字节，所以实际数据长度要减2
                             Dim dataLength As Integer = segmentLength - 2
 
@@ -354,7 +352,7 @@ Module Module2
 
         ' 定义需要保留的块类型（关键图像数据块，以及影响图像显示的颜色、背景、尺寸等块）
         ' 其他所有辅助信息块 (如 tIME, tEXt, zTXt, iTXt) 都将被删除
-        Dim removableChunks As HashSet(Of String) = New Generic.HashSet(Of String) From {
+        Dim keptChunks As HashSet(Of String) = New Generic.HashSet(Of String) From {
             "IHDR", "PLTE", "IDAT", "IEND", "tRNS",
             "cHRM", "gAMA", "iCCP", "sBIT", "sRGB",
             "bKGD", "hIST", "pHYs", "sPLT"
@@ -386,7 +384,7 @@ Module Module2
                     Dim chunkType = System.Text.Encoding.ASCII.GetString(chunkTypeBytes)
 
                     ' 判断是否保留该块：只保留列表中的块，其他块全部删除
-                    If removableChunks.Contains(chunkType) Then
+                    If keptChunks.Contains(chunkType) Then
                         ' 保留此块：写入 长度、类型 字段
                         writerStream.Write(chunkLengthBytes, 0, 4)
                         writerStream.Write(chunkTypeBytes, 0, 4)
