@@ -130,8 +130,8 @@ NEXT_LOOP:
         openFileDialog1.Filter = "图片文件(*.jpg;*.jpeg;*.tif)|*.jpg;*.jpeg;*.tif"
         If openFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             For i = 0 To openFileDialog1.FileNames.Length - 1
-                If Not ListBox1.Items.Contains(openFileDialog1.FileNames(i).ToString()) Then
-                    ListBox1.Items.Add(openFileDialog1.FileNames(i).ToString())
+                If Not ListBox1.Items.Contains(openFileDialog1.FileNames(i)) Then
+                    ListBox1.Items.Add(openFileDialog1.FileNames(i))
                     If Not gIsReg Then
                         ' The limit is checked after each add. Picking 3 files into an empty list
                         ' keeps 2 and prompts right after the second.
