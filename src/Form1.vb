@@ -32,7 +32,7 @@ Public Class Form1
         End If
         Dim files() As String = CType(e.Data.GetData(DataFormats.FileDrop), String())
         For Each filePath As String In files
-            Dim isFile As Boolean = IsJPGFile(filePath)
+            Dim isFile As Boolean = IsImageFile(filePath)
             If isFile Then
                 If ListBox1.Items.IndexOf(filePath) >= 0 Then
                     MsgBox("文件已经存在于列表中！", vbInformation, "批量图片属性元数据修改工具")
@@ -148,13 +148,13 @@ NEXT_LOOP:
 
     Private Sub BtnAddFolderFiles_Click(sender As Object, e As EventArgs) Handles BtnAddFolderFiles.Click
         If FrmFolder.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Dim jpgFiles() As String
+            Dim imageFiles() As String
             If bAddSubFolder = True Then
-                jpgFiles = Directory.GetFiles(strFolder, "*.*", SearchOption.AllDirectories).Where(AddressOf IsJPGFile).ToArray()
+                imageFiles = Directory.GetFiles(strFolder, "*.*", SearchOption.AllDirectories).Where(AddressOf IsImageFile).ToArray()
             Else
-                jpgFiles = Directory.GetFiles(strFolder, "*.*", SearchOption.TopDirectoryOnly).Where(AddressOf IsJPGFile).ToArray()
+                imageFiles = Directory.GetFiles(strFolder, "*.*", SearchOption.TopDirectoryOnly).Where(AddressOf IsImageFile).ToArray()
             End If
-            For i = 0 To jpgFiles.Length - 1
+            For i = 0 To imageFiles.Length - 1
                 If Not gIsReg Then
                     ' The limit is checked before each add. With an empty list, files 1 and 2 are
                     ' added and the prompt comes on the third.
@@ -164,15 +164,15 @@ NEXT_LOOP:
                         Exit Sub
                     End If
                 End If
-                If Not ListBox1.Items.Contains(jpgFiles(i)) Then
-                    ListBox1.Items.Add(jpgFiles(i))
+                If Not ListBox1.Items.Contains(imageFiles(i)) Then
+                    ListBox1.Items.Add(imageFiles(i))
                 End If
             Next
             strFolder = ""
         End If
     End Sub
 
-    Private Function IsJPGFile(filePath As String) As Boolean
+    Private Function IsImageFile(filePath As String) As Boolean
         ' Only .jpg, .jpeg and .tif match, in any case. A path with no extension gives "" and is
         ' rejected.
         Dim fileExtension As String = System.IO.Path.GetExtension(filePath).ToLower()
