@@ -99,6 +99,11 @@ Friend Class Dialogs
         DirectCast(dialog.Controls("btnOK"), Button).PerformClick()
     End Sub
 
+    ''' <summary>The paths in the main form's file list.</summary>
+    Shared Function Items(main As Form1) As String()
+        Return main.ListBox1.Items.Cast(Of String)().ToArray()
+    End Function
+
     ''' <summary>Drops the paths onto the main form's file list.</summary>
     Shared Sub Drop(main As Form1, ParamArray paths() As String)
         Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, paths), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)

@@ -6,10 +6,6 @@ Imports System.Text
 Public Class JobTests
     Friend Const Limit = "未激活版本每次只能处理不超过2个文件！"
 
-    Private Shared Function Items(main As Form1) As String()
-        Return main.ListBox1.Items.Cast(Of String)().ToArray()
-    End Function
-
     ''' <summary>A 4x3 TIFF written by System.Drawing.</summary>
     Private Shared Function NewTiff(folder As String) As String
         Dim file = Path.Combine(folder, "photo.tif")
@@ -70,9 +66,9 @@ Public Class JobTests
                         Using d As New Dialogs(Sub(f) Dialogs.Pick(f, a), Sub(f) Dialogs.Pick(f, a, b, c))
                             Dim main = d.Main()
                             main.BtnAddFile.PerformClick()
-                            Assert.Equal({a}, Items(main))
+                            Assert.Equal({a}, Dialogs.Items(main))
                             main.BtnAddFile.PerformClick()
-                            Assert.Equal({a, b}, Items(main))
+                            Assert.Equal({a, b}, Dialogs.Items(main))
                             Assert.Equal({"FrmReg", Limit, "FrmReg"}, d.Log)
                             main.Close()
                         End Using
@@ -95,12 +91,12 @@ Public Class JobTests
                                                Sub(f) Dialogs.ChooseFolder(f, three, True))
                             Dim main = d.Main()
                             main.BtnAddFolderFiles.PerformClick()
-                            Assert.Equal({Path.Combine(dir, "a.jpg")}, Items(main))
+                            Assert.Equal({Path.Combine(dir, "a.jpg")}, Dialogs.Items(main))
                             main.BtnAddFolderFiles.PerformClick()
                             Assert.Equal({"FrmReg", "请输入要添加文件的目录？"}, d.Log)
                             Assert.Equal(1, main.ListBox1.Items.Count)
                             main.BtnAddFolderFiles.PerformClick()
-                            Assert.Equal({Path.Combine(dir, "a.jpg"), Path.Combine(dir, "sub", "b.tif")}, Items(main))
+                            Assert.Equal({Path.Combine(dir, "a.jpg"), Path.Combine(dir, "sub", "b.tif")}, Dialogs.Items(main))
                             main.BtnRemoveAllFiles.PerformClick()
                             main.BtnAddFolderFiles.PerformClick()
                             Assert.Equal(2, main.ListBox1.Items.Count)
@@ -125,7 +121,7 @@ Public Class JobTests
                             Assert.Equal({"FrmReg", "文件已经存在于列表中！"}, d.Log)
                             Dialogs.Drop(main, sub1)
                             Assert.Equal(sub1, shown)
-                            Assert.Equal({a, Path.Combine(sub1, "b.tif")}, Items(main))
+                            Assert.Equal({a, Path.Combine(sub1, "b.tif")}, Dialogs.Items(main))
                             main.Close()
                         End Using
                     End Sub)
@@ -141,9 +137,9 @@ Public Class JobTests
                             Assert.Equal(3, main.ListBox1.Items.Count)
                             main.ListBox1.SelectedIndex = 1
                             main.BtnRemoveFile.PerformClick()
-                            Assert.Equal({"a.jpg", "c.jpg"}, Items(main))
+                            Assert.Equal({"a.jpg", "c.jpg"}, Dialogs.Items(main))
                             main.BtnRemoveAllFiles.PerformClick()
-                            Assert.Empty(Items(main))
+                            Assert.Empty(Dialogs.Items(main))
                             main.Close()
                         End Using
                     End Sub)

@@ -45,7 +45,7 @@ Public Class RuleTests
                         Using d As New Dialogs()
                             Dim main = d.Main()
                             Dialogs.Drop(main, names)
-                            Assert.Equal(names.Take(3), main.ListBox1.Items.Cast(Of String)())
+                            Assert.Equal(names.Take(3), Dialogs.Items(main))
                             main.Close()
                         End Using
                     End Sub)
@@ -70,7 +70,7 @@ Public Class RuleTests
                             Assert.Equal({"FrmReg"}, d.Log)
                             main.BtnRemoveAllFiles.PerformClick()
                             main.BtnAddFile.PerformClick()
-                            Assert.Equal({a, b}, main.ListBox1.Items.Cast(Of String)())
+                            Assert.Equal({a, b}, Dialogs.Items(main))
                             Assert.Equal({"FrmReg", JobTests.Limit, "FrmReg"}, d.Log)
                             main.Close()
                         End Using
